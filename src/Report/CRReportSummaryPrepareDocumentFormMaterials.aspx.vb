@@ -1,11 +1,11 @@
+'Stands in for the report renderer that this page's name points to: it answers the summary of the chosen
+'batches (exAction=1) or the prefinish summary of one batch (exAction=3) as a plain page that opens the
+'browser's print dialog, and the summary of the chosen batches as a CSV file (exAction=2).
 Imports System.Globalization
 Imports MySql.Data.MySqlClient
 Imports pRoMiSeLanguage.pRoMiSeLanguage
 Imports System.Text
 
-'Stands in for the report renderer that this page's name points to: it answers the summary of the chosen
-'batches (exAction=1) or the prefinish summary of one batch (exAction=3) as a plain page that opens the
-'browser's print dialog, and the summary of the chosen batches as a CSV file (exAction=2).
 Partial Class Report_CRReportSummaryPrepareDocumentFormMaterials
     Inherits System.Web.UI.Page
 
