@@ -11,14 +11,12 @@ Namespace POSInventoryPOROModule
         Dim objCnn As MySqlConnection
         Dim staffID As Integer
         Dim inventoryID As Integer
-        Dim langID As Integer
 
         Public Sub New(ByVal objDB As CDBUtil, ByVal objCnn As MySqlConnection, ByVal staffID As Integer, ByVal inventoryID As Integer, ByVal langID As Integer)
             Me.objDB = objDB
             Me.objCnn = objCnn
             Me.staffID = staffID
             Me.inventoryID = inventoryID
-            Me.langID = langID
         End Sub
 
 #Region "Staff permission"
