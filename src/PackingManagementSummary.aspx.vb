@@ -580,7 +580,7 @@ Partial Class Inventory_PackingManagementSummary
 
     End Sub
 
-    Sub SearchDocument(ByVal documentTypeID As Integer, ByVal docStatus As Integer, ByVal startDate As Date, ByVal endDate As Date, ByVal batchID() As Integer)
+    Sub SearchDocument(ByVal documentTypeID As Integer, ByVal docStatus As Integer, ByVal startDate As Date, ByVal endDate As Date, ByVal batchID() As Integer, ByVal shopID() As Integer)
 
         Dim resultText As String = ""
 
@@ -595,7 +595,7 @@ Partial Class Inventory_PackingManagementSummary
         End If
         arrBatch = objInv.Batch_SearchRequestBatch(documentTypeID, StatuList, startDate, endDate, InvId, True, True)
 
-        ShowReport(arrBatch, batchID)
+        ShowReport(arrBatch, batchID, shopID)
 
     End Sub
 
@@ -637,11 +637,11 @@ Partial Class Inventory_PackingManagementSummary
                 End If
                 str.Append("<td style=""text-align:center;"">" & j + 1 & "</td>")
                 str.Append("<td style=""text-align:center;""><input type=""checkbox"" id=""cb" & j & """ class=""chks_12"" name=""chk"" value=""" & objData(j).DocumentBatchID & "-" & objData(j).DocumentShopID & """></td>")
-                str.Append("<td>" & objData(j).BatchNumber & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(objData(j).BatchNumber) & "</td>")
                 str.Append("<td>" & objData(j).BatchDate & "</td>")
                 str.Append("<td>" & ShowStatusName(objData(j).BatchStatus) & "</td>")
                 str.Append("<td>" & objData(j).BatchDeliveryDate & "</td>")
-                str.Append("<td>" & objData(j).BatchNote & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(objData(j).BatchNote) & "</td>")
                 str.Append("<td></td>")
                 str.Append("</tr>")
             Next
@@ -654,7 +654,7 @@ Partial Class Inventory_PackingManagementSummary
 
     End Sub
 
-    Sub ShowReport(ByVal objData As List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data), ByVal batchID() As Integer)
+    Sub ShowReport(ByVal objData As List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data), ByVal batchID() As Integer, ByVal batchShopID() As Integer)
 
         Dim stt As String = ""
 
@@ -689,7 +689,7 @@ Partial Class Inventory_PackingManagementSummary
                     rowDisabled = 0
                 End If
                 For i As Integer = 0 To batchID.Count - 1
-                    If objData(j).DocumentBatchID = batchID(i) Then
+                    If objData(j).DocumentBatchID = batchID(i) And objData(j).DocumentShopID = batchShopID(i) Then
                         isCheck = "checked=""checked"""
                         Exit For
                     Else
@@ -698,11 +698,11 @@ Partial Class Inventory_PackingManagementSummary
                 Next
                 str.Append("<td style=""text-align:center;"">" & j + 1 & "</td>")
                 str.Append("<td style=""text-align:center;""><input type=""checkbox"" id=""cb" & j & """ class=""chks_12"" name=""chk"" value=""" & objData(j).DocumentBatchID & "-" & objData(j).DocumentShopID & """ " & isCheck & "></td>")
-                str.Append("<td>" & objData(j).BatchNumber & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(objData(j).BatchNumber) & "</td>")
                 str.Append("<td>" & objData(j).BatchDate & "</td>")
                 str.Append("<td>" & ShowStatusName(objData(j).BatchStatus) & "</td>")
                 str.Append("<td>" & objData(j).BatchDeliveryDate & "</td>")
-                str.Append("<td>" & objData(j).BatchNote & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(objData(j).BatchNote) & "</td>")
                 str.Append("<td></td>")
                 str.Append("</tr>")
             Next
@@ -750,14 +750,14 @@ Partial Class Inventory_PackingManagementSummary
                     If groupid <> arrMat(i).MaterialGroupID Then
                         str.Append("<tr class=""row0"" >")
                         str.Append("<td style=""text-align:center;""></td>")
-                        str.Append("<td colspan=""4""><b>Group : " & arrMat(i).MaterialGroupName & "</b></td>")
+                        str.Append("<td colspan=""4""><b>Group : " & HttpUtility.HtmlEncode(arrMat(i).MaterialGroupName) & "</b></td>")
                         str.Append("</tr>")
                         No = 0
                     End If
                     If deptid <> arrMat(i).MaterialDeptID Then
                         str.Append("<tr class=""row0"" >")
                         str.Append("<td style=""text-align:center;""></td>")
-                        str.Append("<td colspan=""4""><b>Dept : " & arrMat(i).MaterialDeptName & "</b></td>")
+                        str.Append("<td colspan=""4""><b>Dept : " & HttpUtility.HtmlEncode(arrMat(i).MaterialDeptName) & "</b></td>")
                         str.Append("</tr>")
                         No = 0
                     End If
@@ -771,10 +771,10 @@ Partial Class Inventory_PackingManagementSummary
 
 
                     str.Append("<td style=""text-align:center;"">" & No + 1 & ".</td>")
-                    str.Append("<td>" & arrMat(i).MaterialDisplayData.MaterialData.MaterialCode & "</td>")
-                    str.Append("<td>" & arrMat(i).MaterialDisplayData.MaterialData.MaterialName & "</td>")
+                    str.Append("<td>" & HttpUtility.HtmlEncode(arrMat(i).MaterialDisplayData.MaterialData.MaterialCode) & "</td>")
+                    str.Append("<td>" & HttpUtility.HtmlEncode(arrMat(i).MaterialDisplayData.MaterialData.MaterialName) & "</td>")
                     str.Append("<td>" & arrMat(i).MaterialDisplayData.TotalDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
-                    str.Append("<td>" & arrMat(i).MaterialDisplayData.MaterialData.UnitLargeName & "</td>")
+                    str.Append("<td>" & HttpUtility.HtmlEncode(arrMat(i).MaterialDisplayData.MaterialData.UnitLargeName) & "</td>")
                     str.Append("</tr>")
                     groupid = arrMat(i).MaterialGroupID
                     deptid = arrMat(i).MaterialDeptID
@@ -832,10 +832,10 @@ Partial Class Inventory_PackingManagementSummary
                 str.Append("<tr class=""row0"" >")
 
                 str.Append("<td style=""text-align:center;"">" & i + 1 & ".</td>")
-                str.Append("<td>" & listMaterials(i).MaterialData.MaterialCode.ToString & "</td>")
-                str.Append("<td>" & listMaterials(i).MaterialData.MaterialName & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.MaterialCode.ToString) & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.MaterialName) & "</td>")
                 str.Append("<td>" & listMaterials(i).StandardDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
-                str.Append("<td>" & listMaterials(i).MaterialData.UnitLargeName.ToString & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.UnitLargeName.ToString) & "</td>")
                 str.Append("</tr>")
 
             Next
@@ -904,9 +904,9 @@ Partial Class Inventory_PackingManagementSummary
             Dim OutEndDate As Date
             If CDbl(RdoDocs_DdlYear.SelectedValue) > -1 And CDbl(RdoDocs_DdlMonth.SelectedValue) > -1 And CDbl(RdoDocs_DdlDay.SelectedValue) > -1 And CDbl(RdoDues_DdlYear.SelectedValue) > -1 And CDbl(RdoDues_DdlMonth.SelectedValue) > -1 And CDbl(RdoDues_DdlDay.SelectedValue) > -1 Then
 
-                OutStartDate = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), CInt(RdoDocs_DdlDay.SelectedValue))
-                OutEndDate = New Date(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue), CInt(RdoDues_DdlDay.SelectedValue))
-                SearchDocument(currentDocumentTypeID, CInt(ddlDocumentStatus.SelectedValue), OutStartDate, OutEndDate, arrBatchID)
+                OutStartDate = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), Math.Min(CInt(RdoDocs_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue))))
+                OutEndDate = New Date(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue), Math.Min(CInt(RdoDues_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue))))
+                SearchDocument(currentDocumentTypeID, CInt(ddlDocumentStatus.SelectedValue), OutStartDate, OutEndDate, arrBatchID, ShopID)
             End If
 
         End If
@@ -936,8 +936,8 @@ Partial Class Inventory_PackingManagementSummary
         Dim OutEndDate As Date
         If CDbl(RdoDocs_DdlYear.SelectedValue) > -1 And CDbl(RdoDocs_DdlMonth.SelectedValue) > -1 And CDbl(RdoDocs_DdlDay.SelectedValue) > -1 And CDbl(RdoDues_DdlYear.SelectedValue) > -1 And CDbl(RdoDues_DdlMonth.SelectedValue) > -1 And CDbl(RdoDues_DdlDay.SelectedValue) > -1 Then
 
-            OutStartDate = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), CInt(RdoDocs_DdlDay.SelectedValue))
-            OutEndDate = New Date(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue), CInt(RdoDues_DdlDay.SelectedValue))
+            OutStartDate = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), Math.Min(CInt(RdoDocs_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue))))
+            OutEndDate = New Date(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue), Math.Min(CInt(RdoDues_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue))))
 
             SearchDocument(currentDocumentTypeID, CInt(ddlDocumentStatus.SelectedValue), OutStartDate, OutEndDate)
         End If

@@ -13,7 +13,7 @@ Public Class ReportPageTests
         Assert.DoesNotContain("window.open", PostBack(page, "btnPrint", Nothing))
 
         Dim report As String = New WebClient().DownloadString(reportUrl & "&exAction=1&chk=9001-1,9002-2")
-        Assert.Equal({"Code|Material Name|Amount|Unit", "Group : Food", "Dept : Meat", "T-M01|Chicken|7.00|kg", "T-P01|Soup base|2.00|pot",
+        Assert.Equal({"Code|Material Name|Amount|Unit", "Group : Food", "Dept : Meat", "T-M01|Chicken|7.00|kg", "T-P01|Soup base &lt;L&gt;|2.00|pot",
                       "Dept : Veg", "T-V01|Carrot|2.00|kg", "Group : Drink", "Dept : Soft", "T-D01|Cola|1,000.50|case"}, Rows(report))
         Assert.Contains("window.print()", report)
     End Sub
@@ -24,7 +24,7 @@ Public Class ReportPageTests
         Dim csv As String = client.DownloadString(reportUrl & "&exAction=2&chk=9001-1,9002-2")
         Assert.Equal("text/csv", client.ResponseHeaders("Content-Type"))
         Assert.Equal({"""Group"",""Dept"",""Code"",""Material Name"",""Amount"",""Unit""", """Food"",""Meat"",""T-M01"",""Chicken"",""7.00"",""kg""",
-                      """Food"",""Meat"",""T-P01"",""Soup base"",""2.00"",""pot""", """Food"",""Veg"",""T-V01"",""Carrot"",""2.00"",""kg""",
+                      """Food"",""Meat"",""T-P01"",""Soup base <L>"",""2.00"",""pot""", """Food"",""Veg"",""T-V01"",""Carrot"",""2.00"",""kg""",
                       """Drink"",""Soft"",""T-D01"",""Cola"",""1,000.50"",""case"""}, csv.Trim().Split({vbCrLf, vbLf}, StringSplitOptions.None))
     End Sub
 

@@ -65,10 +65,10 @@ Partial Class Report_CRReportSummaryPrepareDocumentFormMaterials
         Dim deptid As Integer = 0
         For Each mat As POSInventoryPOROModule.SummaryMaterialInDocumentMatrixForm_Data In LoadSummary()
             If groupid <> mat.MaterialGroupID Then
-                str.Append("<tr><td colspan=""4""><b>" & ListLangData(9).Lang & " : " & mat.MaterialGroupName & "</b></td></tr>")
+                str.Append("<tr><td colspan=""4""><b>" & ListLangData(9).Lang & " : " & Server.HtmlEncode(mat.MaterialGroupName) & "</b></td></tr>")
             End If
             If deptid <> mat.MaterialDeptID Then
-                str.Append("<tr><td colspan=""4""><b>" & ListLangData(10).Lang & " : " & mat.MaterialDeptName & "</b></td></tr>")
+                str.Append("<tr><td colspan=""4""><b>" & ListLangData(10).Lang & " : " & Server.HtmlEncode(mat.MaterialDeptName) & "</b></td></tr>")
             End If
             str.Append(MaterialRow(mat.MaterialDisplayData.MaterialData, mat.MaterialDisplayData.TotalDisplayAmount))
             groupid = mat.MaterialGroupID
@@ -91,8 +91,8 @@ Partial Class Report_CRReportSummaryPrepareDocumentFormMaterials
     End Sub
 
     Function MaterialRow(ByVal material As POSInventoryPOROModule.Material_Data, ByVal amount As Decimal) As String
-        Return "<tr><td>" & material.MaterialCode & "</td><td>" & material.MaterialName & "</td><td style=""text-align:right;"">" &
-            amount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td><td>" & material.UnitLargeName & "</td></tr>"
+        Return "<tr><td>" & Server.HtmlEncode(material.MaterialCode) & "</td><td>" & Server.HtmlEncode(material.MaterialName) & "</td><td style=""text-align:right;"">" &
+            amount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td><td>" & Server.HtmlEncode(material.UnitLargeName) & "</td></tr>"
     End Function
 
     Sub ShowPrintPage(ByVal rows As StringBuilder)
