@@ -224,7 +224,6 @@ Partial Class Inventory_PackingManagementSummary
 
             Else
 
-                Dim scrList As Integer = -1
                 For i = 0 To entList.Count - 1
 
                     If selYear = entList(i).Value Then
@@ -292,7 +291,6 @@ Partial Class Inventory_PackingManagementSummary
                     RdoDocs_DdlMonth.Items.Add(iItem)
                 Next
             Else
-                Dim scrList As Integer = -1
                 For i = 0 To entList.Count - 1
 
                     If selMonth = entList(i).Value Then
@@ -361,7 +359,6 @@ Partial Class Inventory_PackingManagementSummary
                 Next
             Else
 
-                Dim scrList As Integer = -1
                 For i = 0 To entList.Count - 1
                     If selDay = entList(i).Value Then
                         Dim iItem As ListItem
@@ -562,9 +559,6 @@ Partial Class Inventory_PackingManagementSummary
 
     Sub SearchDocument(ByVal documentTypeID As Integer, ByVal docStatus As Integer, ByVal startDate As Date, ByVal endDate As Date)
 
-        Dim resultText As String = ""
-
-        Dim arrDoc As New List(Of POSInventoryPOROModule.SearchDocumentResult_Data)
         Dim arrBatch As New List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data)
 
         Dim StatuList As String = ""
@@ -582,9 +576,6 @@ Partial Class Inventory_PackingManagementSummary
 
     Sub SearchDocument(ByVal documentTypeID As Integer, ByVal docStatus As Integer, ByVal startDate As Date, ByVal endDate As Date, ByVal batchID() As Integer, ByVal shopID() As Integer)
 
-        Dim resultText As String = ""
-
-        Dim arrDoc As New List(Of POSInventoryPOROModule.SearchDocumentResult_Data)
         Dim arrBatch As New List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data)
 
         Dim StatuList As String = ""
@@ -602,23 +593,6 @@ Partial Class Inventory_PackingManagementSummary
 #Region "Show Report for Select Form"
 
     Sub ShowReport(ByVal objData As List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data))
-
-        Dim stt As String = ""
-
-        Dim date_created As String = ""
-        Dim number_pr As String = ""
-
-        Dim shopRequestId As Integer = 0
-        Dim shopId As Integer = 0
-        Dim from_inventory_id As Integer = 0
-        Dim year_create As Integer = 0
-        Dim yearRequest As Integer = 0
-        Dim monthRequest As Integer = 0
-        Dim dayRequest As Integer = 0
-
-        Dim dayCreate As Integer = 0
-        Dim monthCreate As Integer = 0
-        Dim monthRequestDue As Integer = 0
 
         Dim rowDisabled As Integer = 0
 
@@ -655,23 +629,6 @@ Partial Class Inventory_PackingManagementSummary
     End Sub
 
     Sub ShowReport(ByVal objData As List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data), ByVal batchID() As Integer, ByVal batchShopID() As Integer)
-
-        Dim stt As String = ""
-
-        Dim date_created As String = ""
-        Dim number_pr As String = ""
-
-        Dim shopRequestId As Integer = 0
-        Dim shopId As Integer = 0
-        Dim from_inventory_id As Integer = 0
-        Dim year_create As Integer = 0
-        Dim yearRequest As Integer = 0
-        Dim monthRequest As Integer = 0
-        Dim dayRequest As Integer = 0
-
-        Dim dayCreate As Integer = 0
-        Dim monthCreate As Integer = 0
-        Dim monthRequestDue As Integer = 0
 
         Dim rowDisabled As Integer = 0
 
@@ -810,8 +767,6 @@ Partial Class Inventory_PackingManagementSummary
     Sub SummaryReportPrefinish(ByVal listMaterials As List(Of POSInventoryPOROModule.PrefinishStandardMaterial_Data))
 
         Dim str As New System.Text.StringBuilder
-        Dim resultText As String = ""
-
 
         str.Append("<table class=""adminlist"" cellspacing=""1"">")
         str.Append("<thead>")
@@ -862,7 +817,6 @@ Partial Class Inventory_PackingManagementSummary
     Sub ShowReport()
         Dim chk As String = ""
         Dim arrID() As String
-        Dim StatuList As String = ""
         chk = Request.Form("chk")
 
         Dim basestring As String = ""
@@ -898,7 +852,6 @@ Partial Class Inventory_PackingManagementSummary
             Next
 
             SummaryReport(arrBatchID, ShopID)
-            Dim arr1 As String() = New String(2) {}
 
             Dim OutStartDate As Date
             Dim OutEndDate As Date
@@ -929,8 +882,6 @@ Partial Class Inventory_PackingManagementSummary
     End Function
 
     Protected Sub btnSearchBatch_ServerClick(sender As Object, e As EventArgs) Handles btnSearchBatch.ServerClick
-
-        Dim arr1 As String() = New String(2) {}
 
         Dim OutStartDate As Date
         Dim OutEndDate As Date

@@ -23,9 +23,6 @@ Namespace POSInventoryPOROModule
         Public RequestBatchData As New DocumentBatch_Data
     End Class
 
-    Public Class SearchDocumentResult_Data
-    End Class
-
     Public Class SearchDocumentBatchResult_Data
         Public DocumentBatchID As Integer
         Public DocumentShopID As Integer
