@@ -594,7 +594,7 @@ Partial Class Inventory_PackingManagementSummary
 
     Sub ShowReport(ByVal objData As List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data))
 
-        Dim rowDisabled As Integer = 0
+        Dim rowStripe As Integer = 0
 
         Dim str As New System.Text.StringBuilder
 
@@ -602,12 +602,12 @@ Partial Class Inventory_PackingManagementSummary
 
         If objData.Count > 0 Then
             For j As Integer = 0 To objData.Count - 1
-                If rowDisabled = 0 Then
+                If rowStripe = 0 Then
                     str.Append("<tr class=""row1"" >")
-                    rowDisabled = 1
+                    rowStripe = 1
                 Else
                     str.Append("<tr class=""row0"" >")
-                    rowDisabled = 0
+                    rowStripe = 0
                 End If
                 str.Append("<td style=""text-align:center;"">" & j + 1 & "</td>")
                 str.Append("<td style=""text-align:center;""><input type=""checkbox"" id=""cb" & j & """ class=""chks_12"" name=""chk"" value=""" & objData(j).DocumentBatchID & "-" & objData(j).DocumentShopID & """></td>")
@@ -630,7 +630,7 @@ Partial Class Inventory_PackingManagementSummary
 
     Sub ShowReport(ByVal objData As List(Of POSInventoryPOROModule.SearchDocumentBatchResult_Data), ByVal batchID() As Integer, ByVal batchShopID() As Integer)
 
-        Dim rowDisabled As Integer = 0
+        Dim rowStripe As Integer = 0
 
         Dim str As New System.Text.StringBuilder
         Dim isCheck As String = ""
@@ -638,12 +638,12 @@ Partial Class Inventory_PackingManagementSummary
 
         If objData.Count > 0 Then
             For j As Integer = 0 To objData.Count - 1
-                If rowDisabled = 0 Then
+                If rowStripe = 0 Then
                     str.Append("<tr class=""row1"" >")
-                    rowDisabled = 1
+                    rowStripe = 1
                 Else
                     str.Append("<tr class=""row0"" >")
-                    rowDisabled = 0
+                    rowStripe = 0
                 End If
                 For i As Integer = 0 To batchID.Count - 1
                     If objData(j).DocumentBatchID = batchID(i) And objData(j).DocumentShopID = batchShopID(i) Then
@@ -680,7 +680,7 @@ Partial Class Inventory_PackingManagementSummary
         Dim deptid As Integer = 0
 
         Dim No As Integer = 1
-        Dim cox As Integer = 0
+        Dim rowStripe As Integer = 0
 
         Dim arrInv As New List(Of POSInventoryPOROModule.ListInventory_Data)
         Dim arrMat As New List(Of POSInventoryPOROModule.SummaryMaterialInDocumentMatrixForm_Data)
@@ -718,12 +718,12 @@ Partial Class Inventory_PackingManagementSummary
                         str.Append("</tr>")
                         No = 0
                     End If
-                    If cox <> 0 Then
+                    If rowStripe <> 0 Then
                         str.Append("<tr class=""row0"" >")
-                        cox = 0
+                        rowStripe = 0
                     Else
                         str.Append("<tr class=""row1"" >")
-                        cox = 1
+                        rowStripe = 1
                     End If
 
 
