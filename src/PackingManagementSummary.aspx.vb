@@ -911,7 +911,7 @@ Partial Class Inventory_PackingManagementSummary
 
             script = "window.open('Report/CRReportSummaryPrepareDocumentFormMaterials.aspx?exAction=1&chk=" & HttpUtility.JavaScriptStringEncode(Request.Form("chk")) & HttpUtility.JavaScriptStringEncode(pms_url) & "&selInvID=1','_blank','location=1,status=1,scrollbars=1,width=980,height=600')"
 
-            Page.ClientScript.RegisterStartupScript(Me.[GetType](), "KEY", script, True)
+            Page.ClientScript.RegisterStartupScript(Me.GetType(), "KEY", script, True)
 
             ShowReport()
 
@@ -929,7 +929,7 @@ Partial Class Inventory_PackingManagementSummary
 
             script = "window.open('Report/CRReportSummaryPrepareDocumentFormMaterials.aspx?exAction=2&chk=" & HttpUtility.JavaScriptStringEncode(Request.Form("chk")) & HttpUtility.JavaScriptStringEncode(pms_url) & "&selInvID=1','_blank','location=1,status=1,scrollbars=1,width=980,height=600')"
 
-            Page.ClientScript.RegisterStartupScript(Me.[GetType](), "KEY", script, True)
+            Page.ClientScript.RegisterStartupScript(Me.GetType(), "KEY", script, True)
 
             ShowReport()
 
@@ -964,7 +964,7 @@ Partial Class Inventory_PackingManagementSummary
 
         script = "window.open('Report/CRReportSummaryPrepareDocumentFormMaterials.aspx?exAction=3&chk=" & HttpUtility.JavaScriptStringEncode(Request.Form("chk")) & "&DocumentID=" & HttpUtility.JavaScriptStringEncode(Request.QueryString("DocumentID")) & "&DocumentShopID=" & HttpUtility.JavaScriptStringEncode(Request.QueryString("DocumentShopID")) & HttpUtility.JavaScriptStringEncode(pms_url) & "&selInvID=1','_blank','location=1,status=1,scrollbars=1,width=980,height=600')"
 
-        Page.ClientScript.RegisterStartupScript(Me.[GetType](), "KEY", script, True)
+        Page.ClientScript.RegisterStartupScript(Me.GetType(), "KEY", script, True)
 
     End Sub
 
