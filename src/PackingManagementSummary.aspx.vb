@@ -787,10 +787,10 @@ Partial Class Inventory_PackingManagementSummary
                 str.Append("<tr class=""row0"" >")
 
                 str.Append("<td style=""text-align:center;"">" & i + 1 & ".</td>")
-                str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.MaterialCode.ToString) & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.MaterialCode) & "</td>")
                 str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.MaterialName) & "</td>")
                 str.Append("<td>" & listMaterials(i).StandardDisplayAmount.ToString(formatObject.MaterialQtyFormat, InvC) & "</td>")
-                str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.UnitLargeName.ToString) & "</td>")
+                str.Append("<td>" & HttpUtility.HtmlEncode(listMaterials(i).MaterialData.UnitLargeName) & "</td>")
                 str.Append("</tr>")
 
             Next
