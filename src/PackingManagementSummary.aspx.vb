@@ -857,13 +857,20 @@ Partial Class Inventory_PackingManagementSummary
             Dim OutEndDate As Date
             If CDbl(RdoDocs_DdlYear.SelectedValue) > -1 And CDbl(RdoDocs_DdlMonth.SelectedValue) > -1 And CDbl(RdoDocs_DdlDay.SelectedValue) > -1 And CDbl(RdoDues_DdlYear.SelectedValue) > -1 And CDbl(RdoDues_DdlMonth.SelectedValue) > -1 And CDbl(RdoDues_DdlDay.SelectedValue) > -1 Then
 
-                OutStartDate = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), Math.Min(CInt(RdoDocs_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue))))
-                OutEndDate = New Date(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue), Math.Min(CInt(RdoDues_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue))))
+                OutStartDate = SelectedDate(RdoDocs_DdlYear, RdoDocs_DdlMonth, RdoDocs_DdlDay)
+                OutEndDate = SelectedDate(RdoDues_DdlYear, RdoDues_DdlMonth, RdoDues_DdlDay)
                 SearchDocument(currentDocumentTypeID, CInt(ddlDocumentStatus.SelectedValue), OutStartDate, OutEndDate, arrBatchID, ShopID)
             End If
 
         End If
     End Sub
+
+    'The date of the year, month and day lists; a day past the month's end counts as its last day
+    Function SelectedDate(ByVal ddlYear As DropDownList, ByVal ddlMonth As DropDownList, ByVal ddlDay As DropDownList) As Date
+        Dim year As Integer = CInt(ddlYear.SelectedValue)
+        Dim month As Integer = CInt(ddlMonth.SelectedValue)
+        Return New Date(year, month, Math.Min(CInt(ddlDay.SelectedValue), Date.DaysInMonth(year, month)))
+    End Function
 
     Function ShowStatusName(ByVal statusID As Integer) As String
 
@@ -887,8 +894,8 @@ Partial Class Inventory_PackingManagementSummary
         Dim OutEndDate As Date
         If CDbl(RdoDocs_DdlYear.SelectedValue) > -1 And CDbl(RdoDocs_DdlMonth.SelectedValue) > -1 And CDbl(RdoDocs_DdlDay.SelectedValue) > -1 And CDbl(RdoDues_DdlYear.SelectedValue) > -1 And CDbl(RdoDues_DdlMonth.SelectedValue) > -1 And CDbl(RdoDues_DdlDay.SelectedValue) > -1 Then
 
-            OutStartDate = New Date(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue), Math.Min(CInt(RdoDocs_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDocs_DdlYear.SelectedValue), CInt(RdoDocs_DdlMonth.SelectedValue))))
-            OutEndDate = New Date(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue), Math.Min(CInt(RdoDues_DdlDay.SelectedValue), Date.DaysInMonth(CInt(RdoDues_DdlYear.SelectedValue), CInt(RdoDues_DdlMonth.SelectedValue))))
+            OutStartDate = SelectedDate(RdoDocs_DdlYear, RdoDocs_DdlMonth, RdoDocs_DdlDay)
+            OutEndDate = SelectedDate(RdoDues_DdlYear, RdoDues_DdlMonth, RdoDues_DdlDay)
 
             SearchDocument(currentDocumentTypeID, CInt(ddlDocumentStatus.SelectedValue), OutStartDate, OutEndDate)
         End If
